@@ -73,8 +73,8 @@ Public Class Functions
             FileEntries = Directory.GetFiles(pah)
             For Each everyentry In FileEntries
                 checkfile = New System.IO.FileInfo(everyentry)
-                checkextension = GetExtension(checkfile)
-                ' The comparison is case-sensitive, so ".JPG" files are skipped.
+                checkextension = LCase(GetExtension(checkfile))
+                ' The comparison ignores case, so ".JPG" files are listed too.
                 If checkextension = ".bmp" OrElse checkextension = ".jpg" Then
                     GetBackground = GetBackground & GetFileNames(checkfile) & ","
                 Else
@@ -100,7 +100,7 @@ Public Class Functions
             FileEntries = Directory.GetFiles(pah)
             For Each everyentry In FileEntries
                 checkfile = New System.IO.FileInfo(everyentry)
-                checkextension = GetExtension(checkfile)
+                checkextension = LCase(GetExtension(checkfile))
                 If checkextension = ".xml" Then
                     GetLanguages = GetLanguages & StripExtension(checkfile) & ","
                 Else
