@@ -73,7 +73,7 @@ Public Class Functions
             FileEntries = Directory.GetFiles(pah)
             For Each everyentry In FileEntries
                 checkfile = New System.IO.FileInfo(everyentry)
-                checkextension = LCase(GetExtension(checkfile))
+                checkextension = GetExtension(checkfile)
                 ' The comparison ignores case, so ".JPG" files are listed too.
                 If checkextension = ".bmp" OrElse checkextension = ".jpg" Then
                     GetBackground = GetBackground & GetFileNames(checkfile) & ","
@@ -100,7 +100,7 @@ Public Class Functions
             FileEntries = Directory.GetFiles(pah)
             For Each everyentry In FileEntries
                 checkfile = New System.IO.FileInfo(everyentry)
-                checkextension = LCase(GetExtension(checkfile))
+                checkextension = GetExtension(checkfile)
                 If checkextension = ".xml" Then
                     GetLanguages = GetLanguages & StripExtension(checkfile) & ","
                 Else
@@ -122,7 +122,7 @@ Public Class Functions
     End Function
 
     Private Shared Function GetExtension(ByVal fsi As System.IO.FileSystemInfo) As String
-        Return fsi.Extension
+        Return LCase(fsi.Extension)
     End Function
 
 End Class
