@@ -15,7 +15,7 @@ Public Class Functions
     Public Const InterfaceId As String = "28928710-D7E8-43FC-B1FE-D0DDACDCA7C0"
     Public Const EventsId As String = "41D5E93E-0DF5-424F-A064-FBA8275A9A7E"
 
-    Dim regVersion As RegistryKey
+    Dim regKey As RegistryKey
 
     ''' <summary>
     ''' COM creates the class through this public parameterless constructor.
@@ -32,13 +32,13 @@ Public Class Functions
         Try
             SetRegValue = ""
 
-            regVersion = Registry.CurrentUser.OpenSubKey("SOFTWARE\\norteNix\\Webradio\\" & Path, True)
-            If regVersion Is Nothing Then
-                regVersion = Registry.CurrentUser.CreateSubKey("SOFTWARE\\norteNix\\Webradio\\" & Path)
+            regKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\\norteNix\\Webradio\\" & Path, True)
+            If regKey Is Nothing Then
+                regKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\\norteNix\\Webradio\\" & Path)
             End If
-            If Not (regVersion Is Nothing) Then
-                regVersion.SetValue(Key, Value)
-                regVersion.Close()
+            If Not (regKey Is Nothing) Then
+                regKey.SetValue(Key, Value)
+                regKey.Close()
             End If
 
         Catch ex As Exception
@@ -48,11 +48,11 @@ Public Class Functions
 
     Public Function GetRegValue(ByVal Path As String, ByVal valueName As String) As String
         Dim folder As String
-        regVersion = Registry.CurrentUser.OpenSubKey("SOFTWARE\\norteNix\\Webradio\\" & Path, True)
-        If Not (regVersion Is Nothing) Then
+        regKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\\norteNix\\Webradio\\" & Path, True)
+        If Not (regKey Is Nothing) Then
             ' A missing value reads as "", the same as a missing key.
-            folder = regVersion.GetValue(valueName, "").ToString
-            regVersion.Close()
+            folder = regKey.GetValue(valueName, "").ToString
+            regKey.Close()
             GetRegValue = folder
         Else
             GetRegValue = ""
