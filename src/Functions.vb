@@ -32,9 +32,9 @@ Public Class Functions
         Try
             SetRegValue = ""
 
-            regKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\\norteNix\\Webradio\\" & Path, True)
+            regKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\norteNix\Webradio\" & Path, True)
             If regKey Is Nothing Then
-                regKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\\norteNix\\Webradio\\" & Path)
+                regKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\norteNix\Webradio\" & Path)
             End If
             If Not (regKey Is Nothing) Then
                 regKey.SetValue(Key, Value)
@@ -48,7 +48,7 @@ Public Class Functions
 
     Public Function GetRegValue(ByVal Path As String, ByVal valueName As String) As String
         Dim folder As String
-        regKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\\norteNix\\Webradio\\" & Path, True)
+        regKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\norteNix\Webradio\" & Path, True)
         If Not (regKey Is Nothing) Then
             ' A missing value reads as "", the same as a missing key.
             folder = regKey.GetValue(valueName, "").ToString
