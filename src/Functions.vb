@@ -47,13 +47,11 @@ Public Class Functions
     End Function
 
     Public Function GetRegValue(ByVal Path As String, ByVal valueName As String) As String
-        Dim folder As String
         regKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\norteNix\Webradio\" & Path, True)
         If Not (regKey Is Nothing) Then
             ' A missing value reads as "", the same as a missing key.
-            folder = regKey.GetValue(valueName, "").ToString
+            GetRegValue = regKey.GetValue(valueName, "").ToString
             regKey.Close()
-            GetRegValue = folder
         Else
             GetRegValue = ""
         End If
