@@ -63,12 +63,12 @@ Public Class Functions
             Dim everyentry As String
             Dim checkextension As String
             Dim checkfile As System.IO.FileInfo
-            Dim pah
+            Dim folderPath As String
             GetBackground = ""
             ' Strips the library's file name from its own path, e.g. "C:\App\webradio.dll" gives
             ' "C:\App\Background\".
-            pah = System.Reflection.Assembly.GetExecutingAssembly.Location.Replace("webradio.dll", "") & "Background\"
-            FileEntries = Directory.GetFiles(pah)
+            folderPath = System.Reflection.Assembly.GetExecutingAssembly.Location.Replace("webradio.dll", "") & "Background\"
+            FileEntries = Directory.GetFiles(folderPath)
             For Each everyentry In FileEntries
                 checkfile = New System.IO.FileInfo(everyentry)
                 checkextension = GetExtension(checkfile)
@@ -92,10 +92,10 @@ Public Class Functions
             Dim everyentry As String
             Dim checkextension As String
             Dim checkfile As System.IO.FileInfo
-            Dim pah
+            Dim folderPath As String
             GetLanguages = ""
-            pah = System.Reflection.Assembly.GetExecutingAssembly.Location.Replace("webradio.dll", "") & "Languages\"
-            FileEntries = Directory.GetFiles(pah)
+            folderPath = System.Reflection.Assembly.GetExecutingAssembly.Location.Replace("webradio.dll", "") & "Languages\"
+            FileEntries = Directory.GetFiles(folderPath)
             For Each everyentry In FileEntries
                 checkfile = New System.IO.FileInfo(everyentry)
                 checkextension = GetExtension(checkfile)
