@@ -74,7 +74,7 @@ Public Class Functions
                 checkextension = GetExtension(checkfile)
                 ' The comparison ignores case, so ".JPG" files are listed too.
                 If checkextension = ".bmp" OrElse checkextension = ".jpg" Then
-                    GetBackground = GetBackground & GetFileNames(checkfile) & ","
+                    GetBackground = GetBackground & GetFileName(checkfile) & ","
                 Else
                 End If
             Next
@@ -115,7 +115,7 @@ Public Class Functions
         Return fsi.Name.Remove(Len(fsi.Name) - Len(fsi.Extension), Len(fsi.Extension))
     End Function
 
-    Private Shared Function GetFileNames(ByVal fsi As System.IO.FileSystemInfo) As String
+    Private Shared Function GetFileName(ByVal fsi As System.IO.FileSystemInfo) As String
         Return fsi.Name
     End Function
 
