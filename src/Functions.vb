@@ -75,7 +75,6 @@ Public Class Functions
                 ' The comparison ignores case, so ".JPG" files are listed too.
                 If checkextension = ".bmp" OrElse checkextension = ".jpg" Then
                     GetBackground = GetBackground & GetFileName(checkfile) & ","
-                Else
                 End If
             Next
             ' Drops the trailing comma; with no matching files this throws, shows the message box
@@ -101,7 +100,6 @@ Public Class Functions
                 checkextension = GetExtension(checkfile)
                 If checkextension = ".xml" Then
                     GetLanguages = GetLanguages & StripExtension(checkfile) & ","
-                Else
                 End If
             Next
             GetLanguages = GetLanguages.Remove(Len(GetLanguages) - 1, 1)
